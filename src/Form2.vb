@@ -106,7 +106,7 @@ Public Class Form2
         If TypeOf (DataGridView1.Columns(e.ColumnIndex)) Is DataGridViewButtonColumn AndAlso (e.RowIndex <> -1) Then
             'クリックされた位置にあるセルのオブジェクトを取得します
             IID = DataGridView1.Rows(e.RowIndex).Cells("IID").Value
-            filePath = Path.GetDirectoryName(DataGridView1.Rows(e.RowIndex).Cells("OLDNAME").Value) & "\" & DataGridView1.Rows(e.RowIndex).Cells("FILENAME").Value
+            filePath = Path.Combine(Path.GetDirectoryName(DataGridView1.Rows(e.RowIndex).Cells("OLDNAME").Value), DataGridView1.Rows(e.RowIndex).Cells("FILENAME").Value)
             If Convert.ToString(DataGridView1.Rows(e.RowIndex).Cells("FILENAME").Value) = "NEW" Then
                 filePath = DataGridView1.Rows(e.RowIndex).Cells("OLDNAME").Value
             End If
@@ -128,7 +128,7 @@ Public Class Form2
                     Try
                         If dlg = DialogResult.Yes Then
                             If System.IO.File.Exists(filePath) = True Then
-                                My.Computer.FileSystem.DeleteFile(filePath, FileIO.UIOption.AllDialogs, FileIO.RecycleOption.SendToRecycleBin)
+                                FileIO.FileSystem.DeleteFile(filePath, FileIO.UIOption.AllDialogs, FileIO.RecycleOption.SendToRecycleBin)
                             End If
                             Dim sqlQuery As String = ""
                             Dim ErrMsg As String = ""
@@ -186,7 +186,7 @@ Public Class Form2
         Dim exePG As String = pgList.Rows(pgNo - 1).Item("PGPATH").ToString
         If execFile <> "" Then
             Try
-                Shell(exePG & " """ & execFile, AppWinStyle.NormalFocus)
+                Shell(exePG & " """ & execFile & """", AppWinStyle.NormalFocus)
             Catch ex As Exception
                 MessageBox.Show(ex.Message)
             End Try

@@ -214,7 +214,8 @@ Public Class Formlist
                     If MessageBox.Show("削除してもよろしいですか？", "削除確認", MessageBoxButtons.YesNo, MessageBoxIcon.Question, MessageBoxDefaultButton.Button2) = Windows.Forms.DialogResult.Yes Then
                         ' Cancelling the shell's delete dialog raises OperationCanceledException,
                         ' because the default cancel option throws.
-                        My.Computer.FileSystem.DeleteFile(fpath, Microsoft.VisualBasic.FileIO.UIOption.AllDialogs, Microsoft.VisualBasic.FileIO.RecycleOption.SendToRecycleBin)
+                        Microsoft.VisualBasic.FileIO.FileSystem.DeleteFile(fpath, Microsoft.VisualBasic.FileIO.UIOption.AllDialogs, Microsoft.VisualBasic.FileIO.RecycleOption.SendToRecycleBin)
+                        DataGridView1.Rows.RemoveAt(e.RowIndex)
                     End If
 
                 Case "EXE"
@@ -261,7 +262,7 @@ Public Class Formlist
 
         ' An empty execFile means no 実行 click has happened since the last launch.
         If execFile <> "" Then
-            Shell(execString & " """ & execFile, vbNormalFocus)
+            Shell(execString & " """ & execFile & """", vbNormalFocus)
             ' Clearing the path makes another menu pick do nothing until 実行 is clicked again.
             execFile = ""
         End If
