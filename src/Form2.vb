@@ -105,7 +105,7 @@ Public Class Form2
         Dim colName As String
         If TypeOf (DataGridView1.Columns(e.ColumnIndex)) Is DataGridViewButtonColumn AndAlso (e.RowIndex <> -1) Then
             'クリックされた位置にあるセルのオブジェクトを取得します
-            IID = DataGridView1.Rows(e.RowIndex).Cells("IID").Value
+            IID = Convert.ToString(DataGridView1.Rows(e.RowIndex).Cells("IID").Value)
             filePath = Path.Combine(Path.GetDirectoryName(DataGridView1.Rows(e.RowIndex).Cells("OLDNAME").Value), DataGridView1.Rows(e.RowIndex).Cells("FILENAME").Value)
             If Convert.ToString(DataGridView1.Rows(e.RowIndex).Cells("FILENAME").Value) = "NEW" Then
                 filePath = DataGridView1.Rows(e.RowIndex).Cells("OLDNAME").Value

@@ -29,6 +29,26 @@ Public Class RuleTests
     End Sub
 
     <Fact>
+    Public Sub GridButtons_OnANewRowUseTheFilesOwnPath()
+        Dim explorer = Recorder("explorer")
+        Dim viewer = Recorder("viewer")
+        Reset("<PG><P1>" & viewer & "</P1></PG>")
+        Dim file = NewFile("my doc.txt")
+        Dim f = OpenForm2("pw")
+        f.txtFilePath.Text = Data
+        Press(f.txtFilePath, Keys.Enter)
+
+        ClickCell(f.DataGridView1, "SEL", 0)
+        Assert.Equal(Data, Recorded(explorer))
+        ClickCell(f.DataGridView1, "EXE", 0)
+        PickMenu(f.ContextMenuStrip2, 0)
+        Assert.Equal(file, Recorded(viewer))
+        ClickCell(f.DataGridView1, "DEL", 0)
+        Assert.False(IO.File.Exists(file))
+        f.Close()
+    End Sub
+
+    <Fact>
     Public Sub RestrictedMode_RegistersAndLoadsNoMoreThanThreeFiles()
         Reset()
         For i = 1 To 4
