@@ -19,7 +19,6 @@ Public Class ThreadClass
 
     Public Sub Go()
         Dim workerThread As New Thread(AddressOf DoWork)
-        workerThread.IsBackground = True
         workerThread.Start()
     End Sub
 
