@@ -176,13 +176,12 @@ Module Helpers
     End Sub
 
     ''' <summary>Logs in through Form1 and closes Form2 once it has loaded.</summary>
-    Function Login(password As String) As Form1
+    Sub Login(password As String)
         Dim form As New Form1
         form.Show()
         form.txtPass.Text = password
         OnDialog = Function(d) TypeOf d Is Form2 AndAlso d.Text.StartsWith("FileDataEx_PG")
         form.btnOK.PerformClick()
         OnDialog = Nothing
-        Return form
-    End Function
+    End Sub
 End Module

@@ -22,7 +22,7 @@ Public Class JobTests
         Dim pass = Sql("SELECT PASS, PASSBK FROM PASS")
         Assert.Equal(1, pass.Rows.Count)
         Assert.Equal(Key("pw1"), pass.Rows(0)("PASS"))
-        Assert.Equal("pw1", clsMIROLIX.RetCrypt(pass.Rows(0)("PASSBK").ToString.Split(" "c).Select(Function(h) Convert.ToByte(h, 16)).ToArray(), "0000", True))
+        Assert.Equal("pw1", Plain(pass.Rows(0)("PASSBK"), "0000"))
         Assert.True(login.IsDisposed)
     End Sub
 
