@@ -136,7 +136,7 @@ Public Class Form2
                             sqlQuery &= " WHERE FILENAME='" & Replace(Convert.ToString(DataGridView1.Rows(e.RowIndex).Cells("FILENAME").Value), "'", "''") & "'"
                             clsMIROLIX.queryData(sqlQuery, ErrMsg, Nothing)
                             If ErrMsg = "" Then
-                                DataGridView1.Rows.RemoveAt(e.RowIndex)
+                                CType(DataGridView1.Rows(e.RowIndex).DataBoundItem, DataRowView).Delete()
                             End If
                         End If
                     Catch ex As Exception

@@ -215,7 +215,7 @@ Public Class Formlist
                         ' Cancelling the shell's delete dialog raises OperationCanceledException,
                         ' because the default cancel option throws.
                         Microsoft.VisualBasic.FileIO.FileSystem.DeleteFile(fpath, Microsoft.VisualBasic.FileIO.UIOption.AllDialogs, Microsoft.VisualBasic.FileIO.RecycleOption.SendToRecycleBin)
-                        DataGridView1.Rows.RemoveAt(e.RowIndex)
+                        CType(DataGridView1.Rows(e.RowIndex).DataBoundItem, DataRowView).Delete()
                     End If
 
                 Case "EXE"

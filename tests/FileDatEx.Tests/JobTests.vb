@@ -161,6 +161,7 @@ Public Class JobTests
         Dim f = OpenForm2("pw")
         Register(f)
         Dim stored = Path.Combine(Data, Grid(f.DataGridView1).Rows(0)("FILENAME").ToString)
+        Dim other = f.DataGridView1.Rows(1).Cells("OLDNAME").Value
 
         ClickCell(f.DataGridView1, "SEL", 0)
         Assert.Equal(Data, Recorded(explorer))
@@ -170,6 +171,7 @@ Public Class JobTests
         ClickCell(f.DataGridView1, "DEL", 0)
         Assert.False(IO.File.Exists(stored))
         Assert.Equal(1, f.DataGridView1.Rows.Count)
+        Assert.Equal(other, f.DataGridView1.Rows(0).Cells("OLDNAME").Value)
         Assert.Equal(1, Sql("SELECT * FROM FILEDATA WHERE DELMARK='1' AND FILENAME=@p0", Path.GetFileName(stored)).Rows.Count)
         f.Close()
     End Sub
@@ -251,6 +253,8 @@ Public Class JobTests
         Dim found As New DataTable
         found.Columns.Add("PATH") : found.Columns.Add("SIZE")
         found.Rows.Add(file, 1234567)
+        Dim other = NewFile("b.txt")
+        found.Rows.Add(other, 1)
         Dim list As New Formlist With {.PGPath = programs}
         list.Show()
         list.DT_Show(found)
@@ -268,7 +272,8 @@ Public Class JobTests
         Assert.Equal(file, Clipboard.GetText())
         ClickCell(list.DataGridView1, "DEL", 0)
         Assert.False(IO.File.Exists(file))
-        Assert.Equal(0, list.DataGridView1.Rows.Count)
+        Assert.Equal(1, list.DataGridView1.Rows.Count)
+        Assert.Equal(other, list.DataGridView1.Rows(0).Cells(0).Value)
         list.Close()
     End Sub
 
