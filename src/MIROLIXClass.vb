@@ -201,6 +201,7 @@ Public Class MIROLIXClass
         Dim j As Integer = 0
 
         ''DATAGRIDVIEW列設定
+        DGV.DataSource = Nothing
         DGV.Columns.Clear()
         DGV.AutoGenerateColumns = False
 

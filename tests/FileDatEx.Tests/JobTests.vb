@@ -113,6 +113,9 @@ Public Class JobTests
         f.RadioButton2.Checked = True
         f.Button3.PerformClick()
         Assert.Equal({"1.txt", "2.txt"}, shown())
+        Dim bar = f.DataGridView1.Controls.OfType(Of HScrollBar)().First()
+        bar.Value = bar.Maximum - bar.LargeChange
+        Raise(bar, "OnScroll", New ScrollEventArgs(ScrollEventType.EndScroll, bar.Value))
         f.txtTag.Text = ""
         f.Button3.PerformClick()
         Assert.Equal({"1.txt", "2.txt", "3.txt"}, shown())
@@ -195,6 +198,7 @@ Public Class JobTests
         Dim program = NewFile("viewer.exe")
         Dim f = OpenForm2("pw")
         OnDialog = Function(d) PickFile(d, program)
+        f.OpenFileDialog1.InitialDirectory = Data
         f.btnPGLoad.PerformClick()
 
         Assert.Equal({program}, f.ListBox2.Items.Cast(Of String)())
