@@ -140,6 +140,7 @@ Public Class Form2
                             End If
                         End If
                     Catch ex As Exception
+                        MessageBox.Show(ex.Message)
                     End Try
 
                 Case "EXE"
@@ -723,7 +724,7 @@ Public Class Form2
                 If isPassChg Then
                     tmp = dtTemp.Rows(i).Item("TAG").ToString
                 Else
-                    If tmp = "" Then
+                    If dtQ.Length = 0 OrElse dtQ(0).Item("TAG") = dtTemp.Rows(i).Item("TAG").ToString Then
                         Continue For
                     End If
                 End If
@@ -742,7 +743,9 @@ Public Class Form2
                     If dtTemp.Select(selFlg).Length = 0 Then
                         Exit Do
                     End If
+                    inputKey &= "_"
                 Loop
+                dtTemp.Rows(i).Item("FILENAME") = HATAName
 
             End If
 
@@ -876,12 +879,12 @@ Public Class Form2
             sqlQuery &= " WHERE IID='" & dtTemp.Rows(i).Item("IID").ToString & "'"
 
             Dim dtHantei As New DataTable
-            clsMIROLIX.queryData(sqlQuery, errMsg, Nothing)
 
-            '登録が完了したら、ファイル名をもとに戻す
+            'ファイル名をもとに戻せたら、登録を解除する
 
             Try
                 System.IO.File.Move(IO.Path.GetDirectoryName(OLDName) & "\" & NEWName, OLDName)
+                clsMIROLIX.queryData(sqlQuery, errMsg, Nothing)
             Catch ex As Exception
                 MessageBox.Show(ex.ToString)
             End Try
@@ -958,19 +961,28 @@ Public Class Form2
             sumTemp &= Hex(result(i)).ToString & " "
         Next
         sumTemp = sumTemp.TrimEnd
+        Dim oldKey As String = passKey
+        Dim trans As SQLite.SQLiteTransaction = sqlCon.BeginTransaction()
         sqlQuery = "UPDATE PASS SET PASS='" & newKey & "' ,PASSBK='" & sumTemp & "'"
-        clsMIROLIX.queryData(sqlQuery, errMsg, Nothing)
+        clsMIROLIX.queryData(sqlQuery, errMsg, trans)
         If errMsg = "" Then
             Try
                 passKey = newKey
+                DT_Show()
                 UpdateDB(True)
-                btnFolder_Shori()
+                trans.Commit()
 
                 MessageBox.Show("変更しました。")
+                btnFolder_Shori()
             Catch ex As Exception
-                MessageBox.Show("エラー発生です！　パスワードを変更を取り消します。")
+                If trans.Connection IsNot Nothing Then
+                    trans.Rollback()
+                    passKey = oldKey
+                    MessageBox.Show("エラー発生です！　パスワードを変更を取り消します。")
+                End If
             End Try
-
+        Else
+            trans.Rollback()
         End If
 
 

@@ -177,7 +177,7 @@ Public Class Formlist
 
             For ij = 0 To colName.Length - 1
 
-                If ij <= dt.Columns.Count Then
+                If ij < dt.Columns.Count Then
                     dr("Col" & (ij + 1)) = dt.Rows(ii).Item(ij).ToString
                 End If
             Next
@@ -213,9 +213,13 @@ Public Class Formlist
                     '該当レコードの削除
                     If MessageBox.Show("削除してもよろしいですか？", "削除確認", MessageBoxButtons.YesNo, MessageBoxIcon.Question, MessageBoxDefaultButton.Button2) = Windows.Forms.DialogResult.Yes Then
                         ' Cancelling the shell's delete dialog raises OperationCanceledException,
-                        ' because the default cancel option throws.
-                        Microsoft.VisualBasic.FileIO.FileSystem.DeleteFile(fpath, Microsoft.VisualBasic.FileIO.UIOption.AllDialogs, Microsoft.VisualBasic.FileIO.RecycleOption.SendToRecycleBin)
-                        CType(DataGridView1.Rows(e.RowIndex).DataBoundItem, DataRowView).Delete()
+                        ' because the default cancel option throws; it is shown, and the row stays.
+                        Try
+                            Microsoft.VisualBasic.FileIO.FileSystem.DeleteFile(fpath, Microsoft.VisualBasic.FileIO.UIOption.AllDialogs, Microsoft.VisualBasic.FileIO.RecycleOption.SendToRecycleBin)
+                            CType(DataGridView1.Rows(e.RowIndex).DataBoundItem, DataRowView).Delete()
+                        Catch ex As Exception
+                            MessageBox.Show(ex.Message)
+                        End Try
                     End If
 
                 Case "EXE"

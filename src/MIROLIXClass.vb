@@ -188,7 +188,7 @@ Public Class MIROLIXClass
 
             GridBind(meiDT, DG, Lst, isSEL, False, LstPName, isDEL, isEXE, False, False)
         Catch ex As Exception
-
+            ErrMsg(ex.Message, "エラー")
         End Try
     End Sub
 
@@ -403,7 +403,7 @@ Public Class MIROLIXClass
                 rWk = dtDMY.NewRow
 
                 For j = 0 To colName.Length - 1
-                    If colName(j) IsNot Nothing AndAlso j <= dt.Columns.Count Then
+                    If colName(j) IsNot Nothing AndAlso j < dt.Columns.Count Then
                         If DataPName Is Nothing OrElse DataPName(j) Is Nothing Then
                             If dt.Rows(i).Item(j).ToString = "" Then
                                 If dtDMY.Columns("Col" & (j + 1).ToString).DataType.Name = "String" Then
@@ -469,7 +469,7 @@ Public Class MIROLIXClass
             If Not Trans Is Nothing Then
                 com.Transaction = Trans
             End If
-            If strSql.Split(" ")(0).ToUpper = "SELECT" Then
+            If strSql.TrimStart.Split({" "c, ControlChars.Cr, ControlChars.Lf, ControlChars.Tab})(0).ToUpper = "SELECT" Then
                 da.SelectCommand = com
                 da.Fill(dtWK)
             Else
@@ -487,6 +487,8 @@ Public Class MIROLIXClass
             errMes = ex.Message
             LogSave("ERR..clspts....." & ex.ToString & ":::" & strSql)
         Finally
+            da.Dispose()
+            com.Dispose()
             If sqlCon.State = ConnectionState.Closed Then
                 sqlCon.Open()
             End If
@@ -604,7 +606,7 @@ Public Class MIROLIXClass
         Else
             If SyoriYMD.Length = 2 Then
                 SyoriYMD = Now.ToString("yyyyMM") & SyoriYMD
-            ElseIf IsNumeric(SyoriYMD.Replace("/", "")) Then
+            ElseIf IsNumeric(SyoriYMD.Replace("/", "")) AndAlso SyoriYMD.Replace("/", "").Length <= 8 Then
                 SyoriYMD = CType(SyoriYMD.Replace("/", ""), Integer).ToString("0000")
             End If
         End If
@@ -613,6 +615,9 @@ Public Class MIROLIXClass
 
         If Not IsNumeric(SyoriYMD) Then
             ErrMsg("数字で入力してください", "入力エラー")
+            Err = True
+        ElseIf SyoriYMD.Length > 8 Then
+            ErrMsg("日付が不正です", "入力エラー")
             Err = True
 
         Else
@@ -879,6 +884,7 @@ Public Class MIROLIXClass
             System.IO.File.Copy(TMPXML, XmlFile, True)
 
         Catch ex As Exception
+            ErrMsg("設定ファイル書き込みエラーです。" & vbCrLf & ex.Message, "エラー")
         Finally
             If writer IsNot Nothing AndAlso writer.WriteState <> System.Xml.WriteState.Closed _
                 Then
@@ -936,6 +942,7 @@ Public Class MIROLIXClass
             System.IO.File.Copy(TMPXML, XmlFile, True)
 
         Catch ex As Exception
+            ErrMsg("設定ファイル書き込みエラーです。" & vbCrLf & ex.Message, "エラー")
         Finally
             If writer IsNot Nothing AndAlso writer.WriteState <> System.Xml.WriteState.Closed _
             Then

@@ -81,20 +81,32 @@ Public Class JobTests
         Grid(f.DataGridView1).Rows(0)("TAG") = "#blue"
         f.Button2.PerformClick()
         Assert.Equal("#blue", Plain(Sql("SELECT TAG FROM FILEDATA").Rows(0)("TAG"), Key("pw")))
+        Grid(f.DataGridView1).Rows(0)("TAG") = ""
+        f.Button2.PerformClick()
+        Assert.Equal("", Sql("SELECT TAG FROM FILEDATA").Rows(0)("TAG"))
+
+        ' the same name again, and two names that give the same MD5 name without the extension
+        NewFile("a b.txt") : NewFile("a b.log")
+        f.CheckBox1.Checked = False
+        Register(f)
+        Assert.Equal(3, Sql("SELECT DISTINCT FILENAME FROM FILEDATA").Rows.Count)
+        Assert.Equal(3, Directory.GetFiles(Data).Count(Function(p) Not Path.GetFileName(p).StartsWith("a b")))
         f.Close()
     End Sub
 
     <Fact>
-    Public Sub Job05_RestoreGivesTheNamesBackAndEmptiesFiledata()
+    Public Sub Job05_RestoreGivesTheNamesBackAndDropsOnlyTheRowsOfRestoredFiles()
         Reset()
         Dim file = NewFile("a.txt")
+        Dim gone = NewFile("b.txt")
         Dim f = OpenForm2("pw")
         Register(f)
         Assert.False(IO.File.Exists(file))
+        IO.File.Delete(Path.Combine(Data, Grid(f.DataGridView1).Select("OLDNAME='" & gone & "'")(0)("FILENAME").ToString))
 
         f.Button1.PerformClick()
         Assert.True(IO.File.Exists(file))
-        Assert.Equal(0, Sql("SELECT * FROM FILEDATA").Rows.Count)
+        Assert.Equal(gone, Plain(Sql("SELECT OLDNAME FROM FILEDATA").Rows.Cast(Of DataRow)().Single()("OLDNAME"), Key("pw")))
         f.Close()
     End Sub
 
@@ -139,20 +151,25 @@ Public Class JobTests
         Reset()
         Login("old")
         Dim file = NewFile("a.txt")
+        Dim other = NewFile("b.txt")
         Dim f = OpenForm2("old")
-        Register(f, "a.txt", "#red")
+        Register(f, "a.txt", "#red", "b.txt", "#blue")
 
         f.txtNewPass.Text = ""
         f.Button5.PerformClick()
         Assert.Contains("パスワードを入力してください。", Messages)
+        f.txtTag.Text = "red"
+        f.Button3.PerformClick()
+        f.txtFilePath.Text = ""
         f.txtNewPass.Text = "new"
         f.Button5.PerformClick()
+        Assert.Contains("変更しました。", Messages)
         f.Close()
 
         Assert.Equal(Key("new"), Sql("SELECT PASS FROM PASS").Rows(0)("PASS"))
-        Dim row = Sql("SELECT OLDNAME, TAG FROM FILEDATA").Rows(0)
-        Assert.Equal(file, Plain(row("OLDNAME"), Key("new")))
-        Assert.Equal("#red", Plain(row("TAG"), Key("new")))
+        Dim rows = Sql("SELECT OLDNAME, TAG FROM FILEDATA").Rows
+        Assert.Equal({file, other}, rows.Cast(Of DataRow)().Select(Function(r) Plain(r("OLDNAME"), Key("new"))).OrderBy(Function(n) n))
+        Assert.Equal("#red", Plain(rows.Cast(Of DataRow)().Single(Function(r) Plain(r("OLDNAME"), Key("new")) = file)("TAG"), Key("new")))
     End Sub
 
     <Fact>
@@ -278,6 +295,10 @@ Public Class JobTests
         Assert.False(IO.File.Exists(file))
         Assert.Equal(1, list.DataGridView1.Rows.Count)
         Assert.Equal(other, list.DataGridView1.Rows(0).Cells(0).Value)
+        IO.File.Delete(other)
+        ClickCell(list.DataGridView1, "DEL", 0)
+        Assert.Contains(Messages, Function(m) m.Contains("b.txt"))
+        Assert.Equal(1, list.DataGridView1.Rows.Count)
         list.Close()
     End Sub
 

@@ -140,7 +140,8 @@ Public Class RuleTests
         Assert.False(check("1a", True))
         Assert.False(check("20230230", True))
         Assert.Equal("20230230", box.Text)
-        Assert.Equal({"入力省略できません", "数字で入力してください", "日付が不正です"}, Messages)
+        Assert.False(check("12345678901", True))
+        Assert.Equal({"入力省略できません", "数字で入力してください", "日付が不正です", "日付が不正です"}, Messages)
     End Sub
 
     <Fact>
