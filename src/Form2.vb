@@ -250,25 +250,25 @@ Public Class Form2
             Dim OLDNAME As String = _dtMain.Rows(i).Item("OLDNAME").ToString
             Dim itemTags As String = _dtMain.Rows(i).Item("TAG").ToString
             Dim bytes As String() = OLDNAME.Split(" ")
-            Dim byts As String() = itemTags.Split(" ")
+            Dim tagBytes As String() = itemTags.Split(" ")
             Dim vals As Byte() = New Byte(bytes.Length - 1) {}
             Dim idx As Integer
             For idx = 0 To bytes.Length - 1
                 vals(idx) = Convert.ToInt32(bytes(idx), 16)
             Next
-            Dim valsTag As Byte() = New Byte(byts.Length - 1) {}
+            Dim valsTag As Byte() = New Byte(tagBytes.Length - 1) {}
 
-            For idx = 0 To byts.Length - 1
-                If byts(idx) = "" Then
+            For idx = 0 To tagBytes.Length - 1
+                If tagBytes(idx) = "" Then
                     Exit For
                 End If
-                valsTag(idx) = Convert.ToInt32(byts(idx), 16)
+                valsTag(idx) = Convert.ToInt32(tagBytes(idx), 16)
             Next
             _dtMain.Rows(i).Item("OLDNAME") = clsMIROLIX.RetCrypt(vals, passKey, True)
             _dtMain.Rows(i).Item("TAG") = clsMIROLIX.RetCrypt(valsTag, passKey, True)
         Next
     End Sub
-    Private Sub Form1_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub Form2_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
         clsMIROLIX.textBoxLog = txtSqlLog
         clsMIROLIX.LogFileName = Application.StartupPath & "\log\log_" & Now.ToString("yyyyMMdd") & ".txt"
@@ -362,7 +362,7 @@ Public Class Form2
 
     End Sub
 
-    Private Sub Form1_Closing(ByVal sender As System.Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
+    Private Sub Form2_Closing(ByVal sender As System.Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
         If _ExecMode = "" Then
             clsMIROLIX.DelPARAM("")
             Dim pgName As String
@@ -708,21 +708,21 @@ Public Class Form2
 
             '既に登録済みのタグデータを取得
 
-            Dim tmp As String = ""
-            Dim oldTag As String = ""
-            oldTag = OLDName.Replace("'", "''")
+            Dim newTag As String = ""
+            Dim quotedOldName As String = ""
+            quotedOldName = OLDName.Replace("'", "''")
             Dim dtQ As DataRow()
 
-            dtQ = _dtMain.Select("OLDNAME='" & oldTag & "'")
+            dtQ = _dtMain.Select("OLDNAME='" & quotedOldName & "'")
             If dtQ.Length > 0 Then
                 If dtQ(0).Item("TAG") <> dtTemp.Rows(i).Item("TAG").ToString Then
-                    tmp = dtTemp.Rows(i).Item("TAG").ToString
+                    newTag = dtTemp.Rows(i).Item("TAG").ToString
                 End If
             End If
 
             If NEWName <> "NEW" Then
                 If isPassChg Then
-                    tmp = dtTemp.Rows(i).Item("TAG").ToString
+                    newTag = dtTemp.Rows(i).Item("TAG").ToString
                 Else
                     If dtQ.Length = 0 OrElse dtQ(0).Item("TAG") = dtTemp.Rows(i).Item("TAG").ToString Then
                         Continue For
@@ -751,7 +751,7 @@ Public Class Form2
 
 
             Dim tagRet As Byte()
-            tagRet = clsMIROLIX.MakeCrypt(tmp, passKey, True)
+            tagRet = clsMIROLIX.MakeCrypt(newTag, passKey, True)
             '16進に変換
             Dim tagTemp As String = ""
             For i2 As Integer = 0 To tagRet.Length - 1
@@ -766,7 +766,7 @@ Public Class Form2
             For i2 As Integer = 0 To result.Length - 1
                 sumTemp &= Hex(result(i2)).ToString & " "
             Next
-            If tmp <> "" Then
+            If newTag <> "" Then
                 tagTemp = tagTemp.TrimEnd
             Else
                 tagTemp = ""
@@ -905,11 +905,11 @@ Public Class Form2
             Return
         End If
 
-        Dim byts As String() = txtTag.Text.Split(" ")
+        Dim words As String() = txtTag.Text.Split(" ")
 
-        For i As Integer = 0 To byts.Length - 1
+        For i As Integer = 0 To words.Length - 1
 
-            If byts(i) <> "" Then
+            If words(i) <> "" Then
                 If sqlQuery <> "" Then
                     If RadioButton1.Checked Then
                         sqlQuery &= " AND "
@@ -917,7 +917,7 @@ Public Class Form2
                         sqlQuery &= " OR "
                     End If
                 End If
-                sqlQuery &= " TAG LIKE '%#" & byts(i).Trim.Replace("'", "''") & "%'"
+                sqlQuery &= " TAG LIKE '%#" & words(i).Trim.Replace("'", "''") & "%'"
             End If
         Next
         Dim dt As New DataTable

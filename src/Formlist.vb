@@ -239,11 +239,11 @@ Public Class Formlist
     ''' This always copies column 0 of the first selected cell's row, whichever column was clicked.
     ''' </summary>
     Private Sub CPToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles CPToolStripMenuItem.Click
-        Dim raw_d As Integer = 0
+        Dim selNo As Integer = 0
 
         If DataGridView1.SelectedCells.Count <> 0 Then
-            raw_d = DataGridView1.SelectedCells.Item(0).RowIndex
-            My.Computer.Clipboard.SetText(DataGridView1.Item(0, raw_d).Value.ToString)
+            selNo = DataGridView1.SelectedCells.Item(0).RowIndex
+            My.Computer.Clipboard.SetText(DataGridView1.Item(0, selNo).Value.ToString)
 
         End If
 
@@ -251,18 +251,18 @@ Public Class Formlist
 
     ''' <summary>
     ''' Item text must start with a 1-based number and a dot. For example, "2.xxx" runs PGPATH from
-    ''' row 1. Without a dot, sender2 stays 0 and no valid row is addressed.
+    ''' row 1. Without a dot, pgNo stays 0 and no valid row is addressed.
     ''' </summary>
     Private Sub ContextMenuStrip2_ItemClicked(sender As Object, e As ToolStripItemClickedEventArgs) Handles ContextMenuStrip2.ItemClicked
         'クリックされた項目のテキスト
         Dim cmName As String = e.ClickedItem.Text
-        Dim sender2 As Integer
+        Dim pgNo As Integer
         Dim execString As String = ""
 
         If cmName.Split(".").Length > 1 Then
-            sender2 = CInt(cmName.Split(".").GetValue(0))
+            pgNo = CInt(cmName.Split(".").GetValue(0))
         End If
-        execString = Me.PGPath.Rows(sender2 - 1)("PGPATH").ToString
+        execString = Me.PGPath.Rows(pgNo - 1)("PGPATH").ToString
 
         ' An empty execFile means no 実行 click has happened since the last launch.
         If execFile <> "" Then
