@@ -31,7 +31,7 @@ Public Class Form1
             Dim result As Byte() = clsMIROLIX.MakeCrypt(txtPass.Text, "0000", True)
             Dim sumTemp As String = ""
             For i As Integer = 0 To result.Length - 1
-                sumTemp &= Hex(result(i)).ToString & " "
+                sumTemp &= Hex(result(i)) & " "
             Next
             Using com As New SQLiteCommand("INSERT INTO PASS (PASS, PASSBK) VALUES (@PASS, @PASSBK)", sqlCon)
                 com.Parameters.AddWithValue("@PASS", passKey)

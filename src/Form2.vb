@@ -755,7 +755,7 @@ Public Class Form2
             '16進に変換
             Dim tagTemp As String = ""
             For i2 As Integer = 0 To tagRet.Length - 1
-                tagTemp &= Hex(tagRet(i2)).ToString & " "
+                tagTemp &= Hex(tagRet(i2)) & " "
             Next
 
 
@@ -764,7 +764,7 @@ Public Class Form2
             '16進に変換
             Dim sumTemp As String = ""
             For i2 As Integer = 0 To result.Length - 1
-                sumTemp &= Hex(result(i2)).ToString & " "
+                sumTemp &= Hex(result(i2)) & " "
             Next
             If newTag <> "" Then
                 tagTemp = tagTemp.TrimEnd
@@ -958,7 +958,7 @@ Public Class Form2
         '16進に変換
         Dim sumTemp As String = ""
         For i As Integer = 0 To result.Length - 1
-            sumTemp &= Hex(result(i)).ToString & " "
+            sumTemp &= Hex(result(i)) & " "
         Next
         sumTemp = sumTemp.TrimEnd
         Dim oldKey As String = passKey

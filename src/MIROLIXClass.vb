@@ -77,7 +77,7 @@ Public Class MIROLIXClass
 
         For i = 0 To wmes.Length - 1
 
-            dmy = CByte(pass(j))
+            dmy = pass(j)
 
 
             j = j + 1
