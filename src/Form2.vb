@@ -505,7 +505,7 @@ Public Class Form2
         workerObject.strData = strData
 
         ' 処理スレッドの all-workes コレクションに登録
-        _threadListLock.AcquireWriterLock(-1)
+        _threadListLock.AcquireWriterLock(Timeout.Infinite)
         Me._completeWorkerList.Add(workerObject)
         _threadListLock.ReleaseWriterLock()
 
@@ -514,7 +514,7 @@ Public Class Form2
 
     End Sub
     Public Sub WorkerStart(ByVal workerObject As ThreadClass, ByVal workerThread As System.Threading.Thread)
-        _threadListLock.AcquireWriterLock(-1)
+        _threadListLock.AcquireWriterLock(Timeout.Infinite)
 
         Try
             ' all-worker を処理している現在のスレッドを _treadList に追加
@@ -531,7 +531,7 @@ Public Class Form2
         _threadListLock.ReleaseWriterLock()
     End Sub
     Public Sub WorkerEnd(ByVal workerObject As ThreadClass, ByVal workerThread As System.Threading.Thread)
-        _threadListLock.AcquireWriterLock(-1)
+        _threadListLock.AcquireWriterLock(Timeout.Infinite)
 
         ' _threadList から未使用の スレッドを削除
         _threadList(workerThread.GetHashCode()) = 0
@@ -548,7 +548,7 @@ Public Class Form2
 
     End Sub
     Public Sub UpDateThreadView()
-        _threadListLock.AcquireWriterLock(-1)
+        _threadListLock.AcquireWriterLock(Timeout.Infinite)
         ' 処理キュー変数を設定
         Dim thread As System.Object
         For Each thread In _threadList.Keys
@@ -588,7 +588,7 @@ Public Class Form2
         workerObject.strData = "###" & strData
 
         ' 処理スレッドの all-workes コレクションに登録
-        _threadListLock.AcquireWriterLock(-1)
+        _threadListLock.AcquireWriterLock(Timeout.Infinite)
         Me._completeWorkerList.Add(workerObject)
         _threadListLock.ReleaseWriterLock()
 
