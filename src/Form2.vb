@@ -97,15 +97,10 @@ Public Class Form2
 
     Private Sub DataGridView1_CellContentClick(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles DataGridView1.CellContentClick
         Dim filePath As String = ""
-        Dim sendFileFullPath As String
-        Dim iNewRowIndex As Integer
-
-        Dim IID As String = ""
 
         Dim colName As String
         If TypeOf (DataGridView1.Columns(e.ColumnIndex)) Is DataGridViewButtonColumn AndAlso (e.RowIndex <> -1) Then
             'クリックされた位置にあるセルのオブジェクトを取得します
-            IID = Convert.ToString(DataGridView1.Rows(e.RowIndex).Cells("IID").Value)
             filePath = Path.Combine(Path.GetDirectoryName(DataGridView1.Rows(e.RowIndex).Cells("OLDNAME").Value), DataGridView1.Rows(e.RowIndex).Cells("FILENAME").Value)
             If Convert.ToString(DataGridView1.Rows(e.RowIndex).Cells("FILENAME").Value) = "NEW" Then
                 filePath = DataGridView1.Rows(e.RowIndex).Cells("OLDNAME").Value
@@ -203,7 +198,7 @@ Public Class Form2
         Dim sqlQuery As String = ""
         Dim errMsg As String = ""
 
-        Dim dtTemp As New DataTable
+        Dim dtTemp As DataTable
         sqlQuery = "select count(*) from sqlite_master where type='table' and name='FILEDATA';"
 
         dtTemp = clsMIROLIX.queryData(sqlQuery, errMsg, Nothing)
@@ -385,13 +380,8 @@ Public Class Form2
         GetDTMain()
 
         Dim Files As String() = System.IO.Directory.GetFiles(txtFilePath.Text)
-        Dim targetStr As String
         Dim targetStr2 As String
-        Dim sameName As Integer = 0
         For Each s As String In Files
-            targetStr = s
-            targetStr2 = s
-
             targetStr2 = Path.GetFileName(s)
             targetStr2 = targetStr2.Replace("'", "''")
             Dim fi As New System.IO.FileInfo(s)
@@ -415,9 +405,6 @@ Public Class Form2
     Private Sub btnFolder_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnFolder.Click
 
         If FolderBrowserDialog1.ShowDialog = Windows.Forms.DialogResult.OK Then
-
-            Dim targetStr2 As String
-            Dim sameName As Integer = 0
 
             'チェックするフォルダを取得
             Dim targetFolder As String = FolderBrowserDialog1.SelectedPath
@@ -689,7 +676,7 @@ Public Class Form2
         Dim sqlQuery As String = ""
         Dim errMsg As String = ""
 
-        Dim dtTemp As New DataTable
+        Dim dtTemp As DataTable
         dtTemp = DataGridView1.DataSource
 
         Me.ProgressBar1.Maximum = dtTemp.Rows.Count
@@ -733,12 +720,10 @@ Public Class Form2
                 Dim inputKey As String = ""
                 inputKey = System.IO.Path.GetFileNameWithoutExtension(OLDName)
 
-                Dim sumData As String = ""
                 Dim selFlg As String = ""
                 Do
                     HATAName = clsMIROLIX.EncryptString(inputKey)
                     If CheckBox1.Checked Then HATAName &= IO.Path.GetExtension(OLDName)
-                    sumData = ""
                     selFlg = "FILENAME='" & HATAName & "'"
                     If dtTemp.Select(selFlg).Length = 0 Then
                         Exit Do
@@ -778,7 +763,7 @@ Public Class Form2
             sqlQuery &= " WHERE IID='" & dtTemp.Rows(i).Item("IID").ToString & "'"
 
 
-            Dim dtHantei As New DataTable
+            Dim dtHantei As DataTable
             dtHantei = clsMIROLIX.queryData(sqlQuery, errMsg, Nothing)
             If dtHantei.Rows.Count > 0 Then '更新処理の場合
                 sqlQuery = "UPDATE FILEDATA SET " & "TAG" & "='" & tagTemp & "'"
@@ -863,13 +848,12 @@ Public Class Form2
             Exit Sub
         End If
 
-        Dim dtTemp As New DataTable
+        Dim dtTemp As DataTable
         dtTemp = DataGridView1.DataSource
 
         For i As Integer = 0 To dtTemp.Rows.Count - 1
 
             Dim NEWName As String = ""
-            Dim HATAName As String = ""
             Dim OLDName As String = ""
             NEWName = dtTemp.Rows(i).Item("FILENAME").ToString
             OLDName = dtTemp.Rows(i).Item("OLDNAME").ToString
@@ -877,8 +861,6 @@ Public Class Form2
 
             sqlQuery = "DELETE FROM FILEDATA"
             sqlQuery &= " WHERE IID='" & dtTemp.Rows(i).Item("IID").ToString & "'"
-
-            Dim dtHantei As New DataTable
 
             'ファイル名をもとに戻せたら、登録を解除する
 
@@ -920,7 +902,7 @@ Public Class Form2
                 sqlQuery &= " TAG LIKE '%#" & words(i).Trim.Replace("'", "''") & "%'"
             End If
         Next
-        Dim dt As New DataTable
+        Dim dt As DataTable
         dt = _dtMain.Clone
         Dim sRows As DataRow()
         sRows = _dtMain.Select(sqlQuery)
@@ -947,7 +929,6 @@ Public Class Form2
         End If
 
 
-        Dim dtTemp As New DataTable
         Dim newKey As String
         Using md5Hash As MD5 = MD5.Create()
             newKey = clsMIROLIX.GetMd5Hash(md5Hash, txtNewPass.Text)

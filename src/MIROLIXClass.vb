@@ -668,13 +668,11 @@ Public Class MIROLIXClass
             End If
 
             Dim rowWk As DataRow
-            Dim cnt As Integer = 0
 
             Dim xmlDoc As New System.Xml.XmlDocument
             xmlDoc.XmlResolver = Nothing
             Try
                 xmlDoc.Load(lXmlFileName)
-                Dim workXmlNoties As System.Xml.XmlNodeList = xmlDoc.DocumentElement.ChildNodes
 
                 For Each WorkNode In xmlDoc.ChildNodes
                     Try
@@ -687,7 +685,6 @@ Public Class MIROLIXClass
                                 rowWk.Item("DATA") = workIbElm.InnerText
 
                                 DT.Rows.Add(rowWk)
-                                cnt = cnt + 1
                             Next
                         Next
                     Catch ex As Exception
@@ -766,7 +763,6 @@ Public Class MIROLIXClass
 
     Public Sub SetPARAM(ByVal OYA As String, ByVal KO As String, ByVal Data As String, Optional ByVal XmlFile As String = "")
 
-        Dim xmlDoc As New System.Xml.XmlDocument
         Dim writer As System.Xml.XmlTextWriter
         Dim TMPXML As String = Application.StartupPath & "\Setteidummy.xml"
         Dim i As Integer
@@ -898,7 +894,6 @@ Public Class MIROLIXClass
     End Sub
     Public Sub DelPARAM(Optional ByVal XmlFile As String = "")
 
-        Dim xmlDoc As New System.Xml.XmlDocument
         Dim writer As System.Xml.XmlTextWriter
         Dim TMPXML As String = Application.StartupPath & "\Setteidummy.xml"
         Dim i As Integer
