@@ -127,7 +127,7 @@ Public Class Form2
                             End If
                             Dim sqlQuery As String = ""
                             Dim ErrMsg As String = ""
-                            sqlQuery = "UPDATE " & "FILEDATA" & " SET " & "DELMARK" & "='1' "
+                            sqlQuery = "UPDATE FILEDATA SET DELMARK='1' "
                             sqlQuery &= " WHERE FILENAME='" & Replace(Convert.ToString(DataGridView1.Rows(e.RowIndex).Cells("FILENAME").Value), "'", "''") & "'"
                             clsMIROLIX.queryData(sqlQuery, ErrMsg, Nothing)
                             If ErrMsg = "" Then
@@ -766,13 +766,13 @@ Public Class Form2
             Dim dtHantei As DataTable
             dtHantei = clsMIROLIX.queryData(sqlQuery, errMsg, Nothing)
             If dtHantei.Rows.Count > 0 Then '更新処理の場合
-                sqlQuery = "UPDATE FILEDATA SET " & "TAG" & "='" & tagTemp & "'"
+                sqlQuery = "UPDATE FILEDATA SET TAG='" & tagTemp & "'"
                 If NEWName <> "NEW" Then
-                    sqlQuery &= " , " & "FILENAME" & "='" & Replace(HATAName, "'", "''") & "' "
+                    sqlQuery &= " , FILENAME='" & Replace(HATAName, "'", "''") & "' "
                 End If
 
                 If isPassChg Then
-                    sqlQuery &= " , " & "OLDNAME" & "='" & sumTemp & "' "
+                    sqlQuery &= " , OLDNAME='" & sumTemp & "' "
                 End If
                 sqlQuery &= " WHERE IID='" & dtTemp.Rows(i).Item("IID").ToString & "'"
 
