@@ -1,6 +1,6 @@
 Imports System.IO
 
-''' <summary>The rules, branches and error paths that the jobs rest on.</summary>
+''' <summary>The rules, branches and error paths that the features rest on.</summary>
 Public Class RuleTests
 
     <Fact>

@@ -1,11 +1,11 @@
 Imports System.IO
 
-''' <summary>One test a job of shared/JOBS.md, through the forms as the program builds them.</summary>
-Public Class JobTests
+''' <summary>One test a feature of the program, through the forms as the program builds them.</summary>
+Public Class FeatureTests
     Private Const Restricted As String = "ライセンスキー登録まで、３ファイルまでしか利用できません。"
 
     <Fact>
-    Public Sub Job01_FirstLoginRegistersThePasswordAndOpensForm2WithItsKey()
+    Public Sub FirstLoginRegistersThePasswordAndOpensForm2WithItsKey()
         Reset()
         Dim handedKey As String = Nothing
         Dim login As New Form1
@@ -27,7 +27,7 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub Job02_LoadCreatesFiledataAndShowsRecordsProgramsAndFolder()
+    Public Sub LoadCreatesFiledataAndShowsRecordsProgramsAndFolder()
         Reset("<PG><P1>/usr/bin/viewer</P1></PG><MYDATA><FOLDER>/srv/files</FOLDER></MYDATA>")
         Dim f = OpenForm2("pw")
         Assert.Contains("データベース処理OK", f.txtSqlLog.Text)
@@ -48,7 +48,7 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub Job03_EnterInTheFolderBoxListsUnregisteredFilesAsNew()
+    Public Sub EnterInTheFolderBoxListsUnregisteredFilesAsNew()
         Reset()
         Dim file = NewFile("a b.txt", "abc")
         Dim f = OpenForm2("pw")
@@ -64,7 +64,7 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub Job04_EncryptRenamesNewFilesStoresThemEncryptedAndUpdatesTags()
+    Public Sub EncryptRenamesNewFilesStoresThemEncryptedAndUpdatesTags()
         Reset()
         Dim file = NewFile("a b.txt")
         Dim f = OpenForm2("pw")
@@ -95,7 +95,7 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub Job05_RestoreGivesTheNamesBackAndDropsOnlyTheRowsOfRestoredFiles()
+    Public Sub RestoreGivesTheNamesBackAndDropsOnlyTheRowsOfRestoredFiles()
         Reset()
         Dim file = NewFile("a.txt")
         Dim gone = NewFile("b.txt")
@@ -111,7 +111,7 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub Job06_TagFilterKeepsRowsWithAllOrAnyOfTheWords()
+    Public Sub TagFilterKeepsRowsWithAllOrAnyOfTheWords()
         Reset()
         NewFile("1.txt") : NewFile("2.txt") : NewFile("3.txt")
         Dim f = OpenForm2("pw")
@@ -135,7 +135,7 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub Job07_ReloadReadsTheGridAgainFromTheDatabase()
+    Public Sub ReloadReadsTheGridAgainFromTheDatabase()
         Reset()
         Dim f = OpenForm2("pw")
         Assert.Equal(0, Grid(f.DataGridView1).Rows.Count)
@@ -147,7 +147,7 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub Job08_PasswordChangeUpdatesPassAndReencryptsTheRecords()
+    Public Sub PasswordChangeUpdatesPassAndReencryptsTheRecords()
         Reset()
         Login("old")
         Dim file = NewFile("a.txt")
@@ -173,7 +173,7 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub Job09_GridButtonsOpenTheFolderDeleteTheFileAndRunAProgramOnIt()
+    Public Sub GridButtonsOpenTheFolderDeleteTheFileAndRunAProgramOnIt()
         Dim explorer = Recorder("explorer")
         Dim viewer = Recorder("viewer")
         Reset("<PG><P1>" & viewer & "</P1></PG>")
@@ -197,7 +197,7 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub Job10_CopyPutsTheOriginalFullNameOnTheClipboard()
+    Public Sub CopyPutsTheOriginalFullNameOnTheClipboard()
         Reset()
         Dim file = NewFile("a.txt")
         Dim f = OpenForm2("pw")
@@ -210,7 +210,7 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub Job11_ProgramsJoinTheListAndMenuAndTheDeleteKeyRemovesThem()
+    Public Sub ProgramsJoinTheListAndMenuAndTheDeleteKeyRemovesThem()
         Reset()
         Dim program = NewFile("viewer.exe")
         Dim f = OpenForm2("pw")
@@ -227,7 +227,7 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub Job12_ClosingForm2KeepsTheSettingsForTheNextStart()
+    Public Sub ClosingForm2KeepsTheSettingsForTheNextStart()
         Reset()
         Dim f = OpenForm2("pw")
         f.ListBox2.Items.Add("/usr/bin/viewer")
@@ -245,7 +245,7 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub Job13_AWrongLicenceKeyIsRefusedAndTheProgramStaysRestricted()
+    Public Sub AWrongLicenceKeyIsRefusedAndTheProgramStaysRestricted()
         Reset()
         Dim f = OpenForm2("pw")
         OnDialog = Function(d)
@@ -263,7 +263,7 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub Job14_SearchResultScreenListsFilesAndItsButtonsWork()
+    Public Sub SearchResultScreenListsFilesAndItsButtonsWork()
         Dim explorer = Recorder("explorer")
         Dim viewer = Recorder("viewer")
         Reset()
@@ -303,7 +303,7 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub Job15_WorkerThreadsDeleteOrOnlyCheckOnAThreadOfTheirOwn()
+    Public Sub WorkerThreadsDeleteOrOnlyCheckOnAThreadOfTheirOwn()
         Reset()
         Dim file = NewFile("a.txt")
         Dim folder = Path.Combine(Data, "sub")
@@ -326,7 +326,7 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub Job16_MirolixHelpersDoWhatTheirNamesSay()
+    Public Sub MirolixHelpersDoWhatTheirNamesSay()
         Reset()
         Using md5 = Security.Cryptography.MD5.Create()
             Assert.Equal("900150983cd24fb0d6963f7d28e17f72", clsMIROLIX.GetMd5Hash(md5, "abc"))
