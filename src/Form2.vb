@@ -688,7 +688,7 @@ Public Class Form2
             End If
 
             Dim NEWName As String = ""
-            Dim HATAName As String = ""
+            Dim md5Name As String = ""
             Dim OLDName As String = ""
             NEWName = dtTemp.Rows(i).Item("FILENAME").ToString
             OLDName = dtTemp.Rows(i).Item("OLDNAME").ToString
@@ -715,22 +715,22 @@ Public Class Form2
                         Continue For
                     End If
                 End If
-                HATAName = NEWName
+                md5Name = NEWName
             Else
                 Dim inputKey As String = ""
                 inputKey = System.IO.Path.GetFileNameWithoutExtension(OLDName)
 
-                Dim selFlg As String = ""
+                Dim nameFilter As String = ""
                 Do
-                    HATAName = clsMIROLIX.EncryptString(inputKey)
-                    If CheckBox1.Checked Then HATAName &= IO.Path.GetExtension(OLDName)
-                    selFlg = "FILENAME='" & HATAName & "'"
-                    If dtTemp.Select(selFlg).Length = 0 Then
+                    md5Name = clsMIROLIX.EncryptString(inputKey)
+                    If CheckBox1.Checked Then md5Name &= IO.Path.GetExtension(OLDName)
+                    nameFilter = "FILENAME='" & md5Name & "'"
+                    If dtTemp.Select(nameFilter).Length = 0 Then
                         Exit Do
                     End If
                     inputKey &= "_"
                 Loop
-                dtTemp.Rows(i).Item("FILENAME") = HATAName
+                dtTemp.Rows(i).Item("FILENAME") = md5Name
 
             End If
 
@@ -768,7 +768,7 @@ Public Class Form2
             If dtHantei.Rows.Count > 0 Then '更新処理の場合
                 sqlQuery = "UPDATE FILEDATA SET TAG='" & tagTemp & "'"
                 If NEWName <> "NEW" Then
-                    sqlQuery &= " , FILENAME='" & Replace(HATAName, "'", "''") & "' "
+                    sqlQuery &= " , FILENAME='" & Replace(md5Name, "'", "''") & "' "
                 End If
 
                 If isPassChg Then
@@ -782,7 +782,7 @@ Public Class Form2
                 sqlQuery = "INSERT INTO FILEDATA ("
                 sqlQuery &= "OLDNAME,FILENAME,SIZE,INDATE,TAG) VALUES ("
                 sqlQuery &= "'" & sumTemp & "',"
-                sqlQuery &= "'" & Replace(HATAName, "'", "''") & "',"
+                sqlQuery &= "'" & Replace(md5Name, "'", "''") & "',"
                 sqlQuery &= "'" & dtTemp.Rows(i).Item("SIZE").ToString & "',"
                 sqlQuery &= "'" & dtTemp.Rows(i).Item("INDATE").ToString & "',"
                 sqlQuery &= "'" & tagTemp & "')"
@@ -796,10 +796,10 @@ Public Class Form2
 
                 Try
                     If NEWName = "NEW" Then
-                        Dim NewFileNme As String = ""
+                        Dim NewFileName As String = ""
 
-                        NewFileNme = IO.Path.GetDirectoryName(OLDName) & "\" & HATAName
-                        System.IO.File.Move(OLDName, NewFileNme)
+                        NewFileName = IO.Path.GetDirectoryName(OLDName) & "\" & md5Name
+                        System.IO.File.Move(OLDName, NewFileName)
                         System.IO.File.Delete(OLDName)
                     End If
                 Catch ex As Exception

@@ -113,64 +113,64 @@ Public Class Formlist
         dtmain.Columns.Add("DEL")
         dtmain.Columns.Add("EXE")
 
-        Dim colm1a As New DataGridViewButtonColumn
-        Dim colm1b As New DataGridViewButtonColumn
-        Dim colm1c As New DataGridViewButtonColumn
+        Dim colSEL As New DataGridViewButtonColumn
+        Dim colDEL As New DataGridViewButtonColumn
+        Dim colEXE As New DataGridViewButtonColumn
 
-        Dim dgvStyle1 As New DataGridViewCellStyle
-        Dim dgvStyle2 As New DataGridViewCellStyle
-        Dim dgvStyle3 As New DataGridViewCellStyle
+        Dim stySEL As New DataGridViewCellStyle
+        Dim styDEL As New DataGridViewCellStyle
+        Dim styEXE As New DataGridViewCellStyle
 
         '見出し中央
-        Dim dgvtStyle1 As New DataGridViewCellStyle
-        dgvtStyle1.Alignment = DataGridViewContentAlignment.MiddleCenter
-        dgvtStyle1.Font = New Font("MS UI Gothic", 9, FontStyle.Bold, GraphicsUnit.Point, 128)
+        Dim styHeader As New DataGridViewCellStyle
+        styHeader.Alignment = DataGridViewContentAlignment.MiddleCenter
+        styHeader.Font = New Font("MS UI Gothic", 9, FontStyle.Bold, GraphicsUnit.Point, 128)
 
         '中央 ボタン1
-        dgvStyle1.Alignment = DataGridViewContentAlignment.MiddleCenter
-        dgvStyle1.Font = New Font("MS UI Gothic", 9, FontStyle.Bold, GraphicsUnit.Point, 128)
-        dgvStyle1.ForeColor = Color.Blue
-        dgvStyle1.SelectionBackColor = Color.FromArgb(192, 255, 255)
-        dgvStyle1.SelectionForeColor = Color.Navy
-        colm1a.DataPropertyName = "SEL"
-        colm1a.DefaultCellStyle = dgvStyle1
-        colm1a.HeaderCell.Style = dgvtStyle1
-        colm1a.HeaderText = "表示"
-        colm1a.Name = "SEL"
-        colm1a.ReadOnly = True
-        colm1a.Width = 50
+        stySEL.Alignment = DataGridViewContentAlignment.MiddleCenter
+        stySEL.Font = New Font("MS UI Gothic", 9, FontStyle.Bold, GraphicsUnit.Point, 128)
+        stySEL.ForeColor = Color.Blue
+        stySEL.SelectionBackColor = Color.FromArgb(192, 255, 255)
+        stySEL.SelectionForeColor = Color.Navy
+        colSEL.DataPropertyName = "SEL"
+        colSEL.DefaultCellStyle = stySEL
+        colSEL.HeaderCell.Style = styHeader
+        colSEL.HeaderText = "表示"
+        colSEL.Name = "SEL"
+        colSEL.ReadOnly = True
+        colSEL.Width = 50
 
         '中央 ボタン2
-        dgvStyle2.Alignment = DataGridViewContentAlignment.MiddleCenter
-        dgvStyle2.Font = New Font("MS UI Gothic", 9, FontStyle.Bold, GraphicsUnit.Point, 128)
-        dgvStyle2.ForeColor = Color.Red
-        dgvStyle2.SelectionBackColor = Color.FromArgb(255, 192, 192)
-        dgvStyle2.SelectionForeColor = Color.FromArgb(192, 0, 0)
-        colm1b.DataPropertyName = "DEL"
-        colm1b.DefaultCellStyle = dgvStyle2
-        colm1b.HeaderCell.Style = dgvtStyle1
-        colm1b.HeaderText = "削除"
-        colm1b.Name = "DEL"
-        colm1b.ReadOnly = True
-        colm1b.Width = 50
+        styDEL.Alignment = DataGridViewContentAlignment.MiddleCenter
+        styDEL.Font = New Font("MS UI Gothic", 9, FontStyle.Bold, GraphicsUnit.Point, 128)
+        styDEL.ForeColor = Color.Red
+        styDEL.SelectionBackColor = Color.FromArgb(255, 192, 192)
+        styDEL.SelectionForeColor = Color.FromArgb(192, 0, 0)
+        colDEL.DataPropertyName = "DEL"
+        colDEL.DefaultCellStyle = styDEL
+        colDEL.HeaderCell.Style = styHeader
+        colDEL.HeaderText = "削除"
+        colDEL.Name = "DEL"
+        colDEL.ReadOnly = True
+        colDEL.Width = 50
 
         '中央 ボタン3
-        dgvStyle3.Alignment = DataGridViewContentAlignment.MiddleCenter
-        dgvStyle3.Font = New Font("MS UI Gothic", 9, FontStyle.Bold, GraphicsUnit.Point, 128)
-        dgvStyle3.ForeColor = System.Drawing.Color.Green
-        dgvStyle3.SelectionBackColor = System.Drawing.Color.FromArgb(192, 192, 255)
-        dgvStyle3.SelectionForeColor = System.Drawing.Color.FromArgb(0, 0, 192)
-        colm1c.DataPropertyName = "EXE"
-        colm1c.DefaultCellStyle = dgvStyle3
-        colm1c.HeaderCell.Style = dgvtStyle1
-        colm1c.HeaderText = "実行"
-        colm1c.Name = "EXE"
-        colm1c.ReadOnly = True
-        colm1c.Width = 50
+        styEXE.Alignment = DataGridViewContentAlignment.MiddleCenter
+        styEXE.Font = New Font("MS UI Gothic", 9, FontStyle.Bold, GraphicsUnit.Point, 128)
+        styEXE.ForeColor = System.Drawing.Color.Green
+        styEXE.SelectionBackColor = System.Drawing.Color.FromArgb(192, 192, 255)
+        styEXE.SelectionForeColor = System.Drawing.Color.FromArgb(0, 0, 192)
+        colEXE.DataPropertyName = "EXE"
+        colEXE.DefaultCellStyle = styEXE
+        colEXE.HeaderCell.Style = styHeader
+        colEXE.HeaderText = "実行"
+        colEXE.Name = "EXE"
+        colEXE.ReadOnly = True
+        colEXE.Width = 50
 
-        DGV.Columns.Add(colm1a)
-        DGV.Columns.Add(colm1b)
-        DGV.Columns.Add(colm1c)
+        DGV.Columns.Add(colSEL)
+        DGV.Columns.Add(colDEL)
+        DGV.Columns.Add(colEXE)
 
         For ii = 0 To dt.Rows.Count - 1
             dr = dtmain.NewRow
